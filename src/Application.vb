@@ -1,0 +1,9 @@
+''' <summary>
+''' Application.xaml opens MainWindow through its StartupUri.
+''' </summary>
+Class Application
+
+    ' Application-level events, such as Startup, Exit, and DispatcherUnhandledException
+    ' can be handled in this file.
+
+End Class
