@@ -1,5 +1,6 @@
 ' Plain stand-in for the chart control library's axes, which the package registry here does not
-' serve. It holds only the members that sfChartTest uses.
+' serve. It holds only the members that sfChartTest uses and the plain ranges that the chart's
+' update pass gives them.
 Imports System.Collections.ObjectModel
 Imports System.Windows
 Imports System.Windows.Controls
@@ -17,11 +18,29 @@ Namespace Syncfusion.UI.Xaml.Charts
         Friend Property Area As SfChart
         Friend Property ActualRange As DoubleRange
 
+        ''' <summary>
+        ''' VisibleRange is ActualRange, or 0 to 1 while that is empty.
+        ''' </summary>
         Protected Friend Overridable Sub CalculateVisibleRange(availableSize As Size)
+            VisibleRange = If(ActualRange.IsEmpty, New DoubleRange(0, 1), ActualRange)
         End Sub
 
+        ''' <summary>
+        ''' The stand-in adds no labels of its own.
+        ''' </summary>
         Protected Friend Overridable Sub GenerateVisibleLabels()
         End Sub
+
+        ''' <summary>
+        ''' Where a value lies in VisibleRange: 0 at its Start, 1 at its End.
+        ''' </summary>
+        Friend Overridable Function ValueToFraction(value As Double) As Double
+            Return (value - VisibleRange.Start) / VisibleRange.Delta
+        End Function
+
+        Friend Overridable Function FractionToValue(fraction As Double) As Double
+            Return VisibleRange.Start + fraction * VisibleRange.Delta
+        End Function
 
     End Class
 
@@ -29,10 +48,40 @@ Namespace Syncfusion.UI.Xaml.Charts
         Inherits ChartAxis
 
         Friend sfChartResizableBar As New SfChartResizableBar
+        Private zoomPositionValue As Double
+        Private zoomFactorValue As Double = 1
+
+        Public Property EnableScrollBar As Boolean
 
         Public Property ZoomPosition As Double
-        Public Property ZoomFactor As Double = 1
-        Public Property EnableScrollBar As Boolean
+            Get
+                Return zoomPositionValue
+            End Get
+            Set(value As Double)
+                zoomPositionValue = value
+                Area?.ScheduleUpdate()
+            End Set
+        End Property
+
+        Public Property ZoomFactor As Double
+            Get
+                Return zoomFactorValue
+            End Get
+            Set(value As Double)
+                zoomFactorValue = value
+                Area?.ScheduleUpdate()
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Narrows the base range to the zoomed part, e.g. 0..1000 with ZoomPosition 0.2 and
+        ''' ZoomFactor 0.5 gives 200..700.
+        ''' </summary>
+        Protected Friend Overrides Sub CalculateVisibleRange(availableSize As Size)
+            MyBase.CalculateVisibleRange(availableSize)
+            Dim start As Double = VisibleRange.Start + VisibleRange.Delta * ZoomPosition
+            VisibleRange = New DoubleRange(start, start + VisibleRange.Delta * ZoomFactor)
+        End Sub
 
     End Class
 
@@ -45,14 +94,36 @@ Namespace Syncfusion.UI.Xaml.Charts
 
         Public Property LogarithmicBase As Double = 10
 
+        ''' <summary>
+        ''' VisibleRange is in log units, so a value is first taken as its log to LogarithmicBase.
+        ''' </summary>
+        Friend Overrides Function ValueToFraction(value As Double) As Double
+            Return MyBase.ValueToFraction(Math.Log(value, LogarithmicBase))
+        End Function
+
+        Friend Overrides Function FractionToValue(fraction As Double) As Double
+            Return Math.Pow(LogarithmicBase, MyBase.FractionToValue(fraction))
+        End Function
+
     End Class
 
     Public Class DateTimeCategoryAxis
         Inherits ChartAxisBase2D
 
+        Private intervalTypeValue As DateTimeIntervalType
+
         Public Property Interval As Double
-        Public Property IntervalType As DateTimeIntervalType
         Public Property LabelFormat As String
+
+        Public Property IntervalType As DateTimeIntervalType
+            Get
+                Return intervalTypeValue
+            End Get
+            Set(value As DateTimeIntervalType)
+                intervalTypeValue = value
+                Area?.ScheduleUpdate()
+            End Set
+        End Property
 
     End Class
 
