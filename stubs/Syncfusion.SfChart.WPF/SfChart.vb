@@ -15,8 +15,8 @@ Namespace Syncfusion.UI.Xaml.Charts
     Public MustInherit Class ChartBase
         Inherits Control
 
-        Public Shared ReadOnly RowProperty As DependencyProperty = DependencyProperty.RegisterAttached("Row", GetType(Integer), GetType(ChartBase))
-        Public Shared ReadOnly RowSpanProperty As DependencyProperty = DependencyProperty.RegisterAttached("RowSpan", GetType(Integer), GetType(ChartBase))
+        Private Shared ReadOnly RowProperty As DependencyProperty = DependencyProperty.RegisterAttached("Row", GetType(Integer), GetType(ChartBase))
+        Private Shared ReadOnly RowSpanProperty As DependencyProperty = DependencyProperty.RegisterAttached("RowSpan", GetType(Integer), GetType(ChartBase))
 
         Private isUpdateScheduled As Boolean
 
