@@ -113,6 +113,10 @@ Public Class FastStepLineBitmapSegmentEx
                 ' inclusive and shares index 20 with column 4, so neighbouring lines meet.
                 Dim intStart As Integer = seriesStart + px * intsPerPixel
                 Dim intEnd As Integer = intStart + intsPerPixel
+                ' Rounding can carry the last column's end one index past seriesEnd.
+                If intEnd > seriesEnd Then
+                    intEnd = seriesEnd
+                End If
 
                 ' NaN fails both comparisons. An all-NaN slice therefore leaves valMax at
                 ' Double.MaxValue and is marked empty below.
@@ -132,8 +136,8 @@ Public Class FastStepLineBitmapSegmentEx
                         ' largest. The Double rows are rounded into the Integer array.
                         yPixelMin = cartesianTransformer.TransformToVisible(Double.NaN, valMax).Y
                         yPixelMax = cartesianTransformer.TransformToVisible(Double.NaN, valMin).Y
-                        ' A pair where only one row is NaN is still stored.
-                        If Double.IsNaN(yPixelMin) And Double.IsNaN(yPixelMax) Then
+                        ' A NaN row cannot be stored as an Integer, so the column is left empty.
+                        If Double.IsNaN(yPixelMin) Or Double.IsNaN(yPixelMax) Then
                             yMinMaxPixelPoints.Add({Integer.MinValue, Integer.MinValue})
                         Else
                             yMinMaxPixelPoints.Add({yPixelMin, yPixelMax})
@@ -153,7 +157,7 @@ Public Class FastStepLineBitmapSegmentEx
             For pixel As Integer = 0 To bitmap.PixelWidth - 1
                 Dim xIndex As Integer = seriesStart + CInt(pixel * intsPerPixel)
 
-                If Double.IsNaN(yChartValsArr(xIndex)) Then
+                If Double.IsNaN(cartesianTransformer.TransformToVisible(Double.NaN, yChartValsArr(xIndex)).Y) Then
                     yMinMaxPixelPoints.Add({Integer.MinValue, Integer.MinValue})
                 Else
                     Dim yPixelMinMax As Integer = CInt(cartesianTransformer.TransformToVisible(Double.NaN, yChartValsArr(xIndex)).Y)

@@ -152,7 +152,9 @@ Class MainWindow
     Public Sub ZoomX()
         Console.WriteLine("ZoomX")
         'show zoom in X
-        If zoomMinutes > 0 Then
+        ' Before LoadData there is no ticker, so the full range is shown until LoadData reapplies
+        ' the zoom.
+        If zoomMinutes > 0 AndAlso BaseTicker IsNot Nothing Then
             ' There is one category per minute, so this shows the last zoomMinutes points. For
             ' example, 1440 of 1,440,000 points gives factor 0.001 at position 0.999.
             XAxis.ZoomPosition = 1 - zoomMinutes / BaseTicker.MinuteTimeData.DateTimeList.Count
