@@ -105,9 +105,8 @@ Public Class FastStepLineBitmapSegmentEx
 
             For px As Integer = 0 To bitmap.PixelWidth - 1
 
-                ' Despite the names, valMin collects the largest value and valMax the smallest.
-                Dim valMin As Double = Double.MinValue
-                Dim valMax As Double = Double.MaxValue
+                Dim valMax As Double = Double.MinValue
+                Dim valMin As Double = Double.MaxValue
 
                 ' The conversion to Integer rounds. With 5.0 per column, column 3 covers 15..20
                 ' inclusive and shares index 20 with column 4, so neighbouring lines meet.
@@ -118,15 +117,15 @@ Public Class FastStepLineBitmapSegmentEx
                     intEnd = seriesEnd
                 End If
 
-                ' NaN fails both comparisons. An all-NaN slice therefore leaves valMax at
+                ' NaN fails both comparisons. An all-NaN slice therefore leaves valMin at
                 ' Double.MaxValue and is marked empty below.
                 For intIdx As Integer = intEnd To intStart Step -1
                     '      find the min and max values 
-                    If yChartValsArr(intIdx) > valMin Then valMin = yChartValsArr(intIdx)
-                    If yChartValsArr(intIdx) < valMax Then valMax = yChartValsArr(intIdx)
+                    If yChartValsArr(intIdx) > valMax Then valMax = yChartValsArr(intIdx)
+                    If yChartValsArr(intIdx) < valMin Then valMin = yChartValsArr(intIdx)
                 Next
 
-                If valMax = Double.MaxValue Then
+                If valMin = Double.MaxValue Then
                     yMinMaxPixelPoints.Add({Integer.MinValue, Integer.MinValue})
                 Else
                     Dim yPixelMin As Double
@@ -134,8 +133,8 @@ Public Class FastStepLineBitmapSegmentEx
                     Try
                         ' Element 0 is the row of the smallest value and element 1 the row of the
                         ' largest. The Double rows are rounded into the Integer array.
-                        yPixelMin = cartesianTransformer.TransformToVisible(Double.NaN, valMax).Y
-                        yPixelMax = cartesianTransformer.TransformToVisible(Double.NaN, valMin).Y
+                        yPixelMin = cartesianTransformer.TransformToVisible(Double.NaN, valMin).Y
+                        yPixelMax = cartesianTransformer.TransformToVisible(Double.NaN, valMax).Y
                         ' A NaN row cannot be stored as an Integer, so the column is left empty.
                         If Double.IsNaN(yPixelMin) Or Double.IsNaN(yPixelMax) Then
                             yMinMaxPixelPoints.Add({Integer.MinValue, Integer.MinValue})
