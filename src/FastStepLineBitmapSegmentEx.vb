@@ -264,9 +264,9 @@ Public Class FastStepLineBitmapSegmentEx
 
     End Sub
 
-    Private Sub CreateThumbnail(filename As String, image5 As BitmapSource)
+    Private Sub CreateThumbnail(filename As String, image As BitmapSource)
 
-        If image5 Is Nothing Then
+        If image Is Nothing Then
             Return
         End If
 
@@ -274,7 +274,7 @@ Public Class FastStepLineBitmapSegmentEx
         If filename <> String.Empty Then
             Using stream As Stream = New FileStream(filename, FileMode.Create)
                 Dim encoder As BitmapEncoder = New PngBitmapEncoder()
-                encoder.Frames.Add(BitmapFrame.Create(image5))
+                encoder.Frames.Add(BitmapFrame.Create(image))
                 encoder.Save(stream)
             End Using
         End If
