@@ -19,8 +19,7 @@ Public Class CustomDateTimeCategoryXAxis
             Return
         End If
 
-        Dim sw As New Stopwatch
-        sw = Stopwatch.StartNew()
+        Dim sw As Stopwatch = Stopwatch.StartNew()
 
         Dim axisWidth As Double = (CType(MainWindow.chart.PrimaryAxis, ChartAxis)).ArrangeRect.Width
 

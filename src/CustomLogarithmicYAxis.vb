@@ -60,8 +60,7 @@ Public Class CustomLogarithmicYAxis
     Public Sub ZoomY(visibleXRange As DoubleRange, area As SfChart)
         Dim logMin As Double, logMax As Double, maxY As Double, minY As Double
 
-        Dim sw As New Stopwatch
-        sw = Stopwatch.StartNew()
+        Dim sw As Stopwatch = Stopwatch.StartNew()
 
         If GlobalVariables.MainWindowInstance IsNot Nothing And visibleXRange.Delta > 1 Then
             GetExtremes(visibleXRange.Start, visibleXRange.End, maxY, minY, area, Me)

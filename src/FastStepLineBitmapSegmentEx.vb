@@ -48,8 +48,7 @@ Public Class FastStepLineBitmapSegmentEx
 
         If transformer IsNot Nothing And Me.Series.DataCount > 0 Then
             Dim cartesianTransformer As ChartCartesianTransformer = DirectCast(transformer, ChartCartesianTransformer)
-            Dim sw As New Stopwatch
-            sw = Stopwatch.StartNew()
+            Dim sw As Stopwatch = Stopwatch.StartNew()
             CalculatePoints(cartesianTransformer)
             Console.WriteLine("CalculatePoints method for {0} completed in {1} milliseconds.", Me.Series.Name, sw.ElapsedMilliseconds)
 

@@ -26,11 +26,9 @@ Public Class ViewModel
     Public Sub AddMinutes(ByVal inTicker As Ticker)
 
         Console.WriteLine("Creating Minute data...")
-        Dim watch As New Stopwatch
-        watch = Stopwatch.StartNew
+        Dim watch As Stopwatch = Stopwatch.StartNew
 
         Dim mydate As Date = inTicker.StartDay
-        Dim dayCount As Integer = 0
 
         inTicker.MinuteTimeData.SingleLists.Add(New List(Of Single))
         Dim price As Single = inTicker.StartPrice
