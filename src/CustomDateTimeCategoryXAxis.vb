@@ -15,13 +15,13 @@ Public Class CustomDateTimeCategoryXAxis
 
     Protected Overrides Sub GenerateVisibleLabels()
         ' Before the first arrange the width is zero; returning here avoids dividing by it below.
-        If CType(MainWindow.chart.PrimaryAxis, ChartAxis).ArrangeRect.Width = 0 Then
+        If MainWindow.chart.PrimaryAxis.ArrangeRect.Width = 0 Then
             Return
         End If
 
         Dim sw As Stopwatch = Stopwatch.StartNew()
 
-        Dim axisWidth As Double = (CType(MainWindow.chart.PrimaryAxis, ChartAxis)).ArrangeRect.Width
+        Dim axisWidth As Double = MainWindow.chart.PrimaryAxis.ArrangeRect.Width
 
         Dim valuesPerPixel As Integer = CInt((Me.VisibleRange.End - Me.VisibleRange.Start) / axisWidth)
         If valuesPerPixel < 1 Then
@@ -34,17 +34,15 @@ Public Class CustomDateTimeCategoryXAxis
 
         Dim SP As ChartSeriesBase = MainWindow.SeriesPrice
 
-        Dim xValues As IEnumerable = CType(SP.GetType().GetProperty("ActualXValues", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.GetProperty).GetValue(SP), IEnumerable)
-
-        Dim xList As List(Of Double) = CType(xValues, List(Of Double))
+        Dim xList As List(Of Double) = CType(SP.GetType().GetProperty("ActualXValues", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.GetProperty).GetValue(SP), List(Of Double))
 
         If xList IsNot Nothing AndAlso xList.Count > 0 Then
 
             Dim labelInterval = Me.Interval
             ' Visible start rounded down to a multiple of Interval, e.g. Start 37 with Interval 5
             ' gives index 35.
-            Dim startLabelDate = CInt(Me.VisibleRange.Start - (Me.VisibleRange.Start Mod labelInterval))
-            Dim firstDate As DateTime = ChartExtensionUtils.FromOADate(xList(startLabelDate))
+            Dim startLabelIndex = CInt(Me.VisibleRange.Start - (Me.VisibleRange.Start Mod labelInterval))
+            Dim firstDate As DateTime = ChartExtensionUtils.FromOADate(xList(startLabelIndex))
 
             Dim surface = CType(GetType(SfChart).GetMethod("GetFastRenderSurface", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.InvokeMethod).Invoke(GlobalVariables.MainWindowInstance.chart, Nothing), Media.Imaging.WriteableBitmap)
             ' One candidate index per pixel column of the render surface, e.g. 2000 visible
@@ -55,7 +53,7 @@ Public Class CustomDateTimeCategoryXAxis
 
             For i As Integer = 0 To surface.PixelWidth - 1
                 Dim index As Integer = Me.VisibleRange.Start + CInt(i * step_size)
-                Dim labelDate As DateTime = CType(ChartExtensionUtils.FromOADate(xList(index)), DateTime)
+                Dim labelDate As DateTime = ChartExtensionUtils.FromOADate(xList(index))
 
                 ' Columns before the next boundary get no label, so each boundary is labelled at
                 ' most once. After a gap in the dates, the label lands on the first date past the
@@ -109,16 +107,16 @@ Public Class CustomDateTimeCategoryXAxis
         ' Each custom Y axis rezooms to the new X range only when flagged. The flag is cleared so
         ' later layout passes keep that range.
         For Each axis As ChartAxis In chartArea.Axes
-            Dim yAxis = TryCast(axis, CustomLogarithmicYAxis)
-            If yAxis IsNot Nothing OrElse TypeOf axis Is CustomNumericalYAxis Then
-                Dim yAxis2 = TryCast(axis, CustomNumericalYAxis)
-                If yAxis IsNot Nothing AndAlso yAxis.IsUpdateNeeded Then
-                    yAxis.ZoomY(Me.VisibleRange, chartArea)
-                    yAxis.IsUpdateNeeded = False
+            Dim logYAxis = TryCast(axis, CustomLogarithmicYAxis)
+            If logYAxis IsNot Nothing OrElse TypeOf axis Is CustomNumericalYAxis Then
+                Dim numericalYAxis = TryCast(axis, CustomNumericalYAxis)
+                If logYAxis IsNot Nothing AndAlso logYAxis.IsUpdateNeeded Then
+                    logYAxis.ZoomY(Me.VisibleRange, chartArea)
+                    logYAxis.IsUpdateNeeded = False
                 End If
-                If yAxis2 IsNot Nothing AndAlso yAxis2.IsUpdateNeeded Then
-                    yAxis2.ZoomY(Me.VisibleRange, chartArea)
-                    yAxis2.IsUpdateNeeded = False
+                If numericalYAxis IsNot Nothing AndAlso numericalYAxis.IsUpdateNeeded Then
+                    numericalYAxis.ZoomY(Me.VisibleRange, chartArea)
+                    numericalYAxis.IsUpdateNeeded = False
                 End If
 
             End If
