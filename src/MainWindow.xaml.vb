@@ -25,7 +25,7 @@ Class MainWindow
 
         ' This must run after CreateAxes, because it keeps only the axis held in XAxis.
         ClearAxes()
-        AddRow2()
+        AddPriceRow()
         AddAnnotationRow()
 
         chart.Behaviors.Add(New ChartCrossHairBehaviorEx(chart))
@@ -116,7 +116,7 @@ Class MainWindow
         Next
     End Sub
 
-    Public Sub AddRow2()
+    Public Sub AddPriceRow()
         'add a row for the Y axis
         Dim rowx As ChartRowDefinition
         With chart.RowDefinitions
@@ -203,7 +203,7 @@ Class MainWindow
 
         Dim priceList As New List(Of Double)
         For cnt = 0 To BaseTicker.MinuteTimeData.SingleLists(0).Count - 1
-            priceList.Add(CDbl(BaseTicker.MinuteTimeData.SingleLists(0)(cnt)))
+            priceList.Add(BaseTicker.MinuteTimeData.SingleLists(0)(cnt))
         Next
         SeriesPrice.GetType.GetProperty("YValues", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.GetProperty).SetValue(SeriesPrice, priceList)
 
