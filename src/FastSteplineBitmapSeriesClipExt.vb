@@ -35,7 +35,7 @@ Public Class FastSteplineBitmapSeriesClipExt
         Segments.Clear()
         If Segments.Count = 0 Then
 
-            customSegment = New FastStepLineBitmapSegmentEx(ActualXValues, YValues, DirectCast(Me, ChartSeriesBase))
+            customSegment = New FastStepLineBitmapSegmentEx(ActualXValues, YValues, Me)
             Segments.Add(customSegment)
 
             Dim xValues As List(Of Double) = GetXValues()
