@@ -6,10 +6,10 @@ Imports System.Diagnostics
 Public Class ChartCrossHairBehaviorEx
     Inherits ChartCrossHairBehavior
     Public chart As SfChart
-    Public Sub New(inSfChartEx As SfChart)
+    Public Sub New(inChart As SfChart)
         MyBase.New
         '  Called to setup Zoom extension
-        Me.chart = inSfChartEx
+        Me.chart = inChart
     End Sub
     ''' <summary>
     ''' Empty, so the base size-change handling does not run.
